@@ -115,7 +115,7 @@ Public Class clsIxdeLio
 
             With InputModePanel
                 If .Enabled Then
-                    lWorkingHeight = lWorkingHeight - CInt(.Bounds.Height)
+                    lWorkingHeight = lWorkingHeight - .Bounds.Height
                     ' lMenuSIP is negative, so subtracting it adds the menu allowance back: the
                     ' keyboard height replaces it. For example, with -25, the height goes down by
                     ' the keyboard height and then up by 25.

@@ -27,7 +27,7 @@ Public Class clsIxdeLio
 
         ' Any runtime error exits silently, leaving the ByRef outputs with whatever values they
         ' held at that point.
-        On Error GoTo L0
+        On Error GoTo ExitOnError
 
         Dim lMenuSIP As Long = 0
 
@@ -128,7 +128,7 @@ Public Class clsIxdeLio
 
         Exit Sub
 
-L0:
+ExitOnError:
 
     End Sub
 
